@@ -55,7 +55,7 @@ Partial Public Class Slider
         MyBase.OnResize(e)
     End Sub
 
-    Private Sub Slider_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub Slider_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
         ' Everything is drawn into an off-screen bitmap first and copied to the screen in one
         ' draw to avoid flicker.
@@ -79,7 +79,7 @@ Partial Public Class Slider
 
     End Sub
 
-    Private Sub Slider_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Slider_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         Moving = False
         SnapBackTimer.Enabled = True
     End Sub
