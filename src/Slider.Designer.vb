@@ -1,4 +1,5 @@
 Partial Public Class Slider
+    Private Const RIGHTLIMIT As Integer = BACKWIDTH - BUTTONWIDTH - LEFTLIMIT
 
     Public Sub New()
         AppDir = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("\"c, "/"c)
@@ -18,9 +19,9 @@ Partial Public Class Slider
 
     Private Sub Slider_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
         If Not Moving Then Exit Sub
-        ButtonPos.X = Math.Max(LEFTLIMIT, Math.Min(e.X - StartPos.X, BACKWIDTH - BUTTONWIDTH - LEFTLIMIT))
+        ButtonPos.X = Math.Max(LEFTLIMIT, Math.Min(e.X - StartPos.X, RIGHTLIMIT))
         Invalidate()
-        If ButtonPos.X = BACKWIDTH - BUTTONWIDTH - LEFTLIMIT Then
+        If ButtonPos.X = RIGHTLIMIT Then
             Moving = False
             RaiseEvent EndOfSlider()
         End If
