@@ -65,11 +65,15 @@ Partial Public Class Slider
 
         ' The hint text shows only while the button rests at the left edge.
         If ButtonPos.X <= LEFTLIMIT Then
+            Dim fntHint As New Font(FontFamily.GenericSerif, FONTSIZE, FontStyle.Regular)
+            Dim brushHint As New SolidBrush(Color.DimGray)
             Dim strWidth As SizeF = g.MeasureString(SlideText, _
-                   New Font(FontFamily.GenericSerif, FONTSIZE, FontStyle.Regular))
+                   fntHint)
             ' The text is centred in the track right of the button: (404 + 95) / 2 = 249.5.
-            g.DrawString(SlideText, New Font(FontFamily.GenericSerif, FONTSIZE, FontStyle.Regular), _
-                    New SolidBrush(Color.DimGray), (Width + BUTTONWIDTH) / 2 - CInt(strWidth.Width / 2), (Height / 2 - CInt(strWidth.Height / 2)))
+            g.DrawString(SlideText, fntHint, _
+                    brushHint, (Width + BUTTONWIDTH) / 2 - CInt(strWidth.Width / 2), (Height / 2 - CInt(strWidth.Height / 2)))
+            fntHint.Dispose()
+            brushHint.Dispose()
         End If
 
         g.DrawImage(bmpSlider, ButtonPos.X, ButtonPos.Y)
