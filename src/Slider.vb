@@ -67,10 +67,10 @@ Partial Public Class Slider
         If ButtonPos.X <= LEFTLIMIT Then
             Dim fntHint As New Font(FontFamily.GenericSerif, FONTSIZE, FontStyle.Regular)
             Dim brushHint As New SolidBrush(Color.DimGray)
-            Dim strWidth As SizeF = g.MeasureString(SlideText, fntHint)
+            Dim strSize As SizeF = g.MeasureString(SlideText, fntHint)
             ' The text is centred in the track right of the button: (404 + 95) / 2 = 249.5.
             g.DrawString(SlideText, fntHint, _
-                    brushHint, (Width + BUTTONWIDTH) / 2 - CInt(strWidth.Width / 2), (Height / 2 - CInt(strWidth.Height / 2)))
+                    brushHint, (Width + BUTTONWIDTH) / 2 - CInt(strSize.Width / 2), (Height / 2 - CInt(strSize.Height / 2)))
             fntHint.Dispose()
             brushHint.Dispose()
         End If
